@@ -142,7 +142,7 @@ Public Class frmMoveset
 
     ''' <summary>
     ''' Start of the selected entry's level/move pairs: base offset plus header bytes, then a
-    ''' crystal shift. Example: index 99 gives 274757 + 4 = 274761, or 274761 - 520 = 274241 in
+    ''' crystal shift. Example: index 99 gives 274942 + 4 = 274946, or 274946 - 520 = 274426 in
     ''' crystal (90 is the first threshold below 99).
     ''' </summary>
     Private Function GetStartOffset() As Integer
