@@ -72,14 +72,17 @@ Public Class frmMoveset
     End Sub
 
     ''' <summary>
-    ''' selectedFile is repointed so later Save clicks write here too; ofd1 follows because SaveGame
-    ''' passes it to GetROMContents.
+    ''' SaveGame reads the open ROM through ofd1 and writes it with the edit to the chosen file. Once
+    ''' that file is written, selectedFile is repointed so later Save clicks write there too, and ofd1
+    ''' follows so they read it.
     ''' </summary>
     Private Sub mnuSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveAs.Click
         If sfd1.ShowDialog = DialogResult.OK Then
+            SaveGame(sfd1.FileName)
+            If Not File.Exists(sfd1.FileName) Then Exit Sub
             selectedFile = sfd1.FileName
             ofd1.FileName = selectedFile
-            SaveGame(selectedFile)
+            modGSC.GetROMContents(ofd1)
         End If
     End Sub
 
@@ -118,9 +121,8 @@ Public Class frmMoveset
         If fActive AndAlso dgvMoves.SelectedRows.Count > 0 Then
             Try
                 cboList.SelectedItem = dgvMoves(2, dgvMoves.CurrentCell.RowIndex).Value
-                ' Row n is read at startOffset + n*2, which matches only while rows are in offset
-                ' order.
-                Dim currentLv As Integer = Integer.Parse(romBytes(GetStartOffset() + dgvMoves.SelectedRows(0).Index * 2), NumberStyles.HexNumber)
+                ' The level is read from the same row as the move, whatever the grid's sort.
+                Dim currentLv As Integer = dgvMoves(1, dgvMoves.CurrentCell.RowIndex).Value
                 nudLv.Value = Decimal.Parse(currentLv)
                 ' Setting cboList and nudLv fires EnableButton, so Save is switched off again; no
                 ' edit has been made yet.
@@ -198,8 +200,9 @@ Public Class frmMoveset
         Next
         Try
             Dim fi As New FileInfo(fileName)
-            ' WriteAllBytes cannot overwrite a read-only file, so the attribute is cleared first.
-            If fi.IsReadOnly Then
+            ' WriteAllBytes cannot overwrite a read-only file, so the attribute is cleared first. A new
+            ' file (Save as) has no attribute to read.
+            If fi.Exists AndAlso fi.IsReadOnly Then
                 System.IO.File.SetAttributes(fileName, FileAttributes.Normal)
             End If
             File.WriteAllBytes(fileName, toBytes)

@@ -34,10 +34,10 @@ Friend Module Harness
                 b(l(0) + i - 1) = CByte(l(i))
             Next
         Next
-        Return Save(b)
+        Return TempFile(b)
     End Function
 
-    Public Function Save(b As Byte()) As String
+    Public Function TempFile(b As Byte()) As String
         Dim file As String = Path.Combine(folder, Guid.NewGuid().ToString("N") & ".gbc")
         IO.File.WriteAllBytes(file, b)
         Return file
@@ -71,13 +71,26 @@ Friend Module Harness
         Pump()
     End Sub
 
+    ''' <summary>Clicks c with the mouse button given, at point p of c or at its centre.</summary>
+    Public Sub Click(c As Control, Optional p As Point? = Nothing, Optional button As Integer = 1)
+        Dim at As Point = c.PointToScreen(If(p, New Point(c.Width \ 2, c.Height \ 2)))
+        Process.Start("xdotool", String.Format("mousemove {0} {1} click {2}", at.X, at.Y, button)).WaitForExit()
+        Pump()
+    End Sub
+
     Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
         For Each d As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If Owned.Contains(d) OrElse Not d.Visible Then Continue For
             Dim text As Reflection.FieldInfo = d.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Dialogs.Add(d.Text & If(text Is Nothing, "", ": " & text.GetValue(d)))
             If Answers.Count > 0 Then d.ActiveControl.Text = Answers.Dequeue()
-            If d.AcceptButton Is Nothing Then d.Close() Else d.AcceptButton.PerformClick()
+            ' Answered after this tick, so that a dialog it opens (Save as asks before it overwrites)
+            ' is answered by the next one.
+            Owned.Add(d)
+            d.BeginInvoke(New MethodInvoker(Sub()
+                                                If d.AcceptButton Is Nothing Then d.Close() Else d.AcceptButton.PerformClick()
+                                                Owned.Remove(d)
+                                            End Sub))
         Next
     End Sub
 End Module
