@@ -35,6 +35,7 @@ Module modDGVEvents
                     If .ContextMenuStrip Is Nothing Then cmsDGVCopy = New ContextMenuStrip Else cmsDGVCopy = .ContextMenuStrip
                     With cmsDGVCopy
                         .Items.Add(mnuCellCopy)
+                        .Tag = dgv
                         AddHandler .Opening, AddressOf cmsDGVCopy_Opening
                     End With
 
@@ -47,7 +48,7 @@ Module modDGVEvents
                     .BackgroundColor = ctrl.FindForm.BackColor
                     AddHandler .CurrentCellChanged, AddressOf dgv_CurrentCellChanged
                     AddHandler .CellMouseDown, AddressOf dgv_CellMouseDown
-                    Dim cmsColumnHidden As New System.Windows.Forms.ContextMenuStrip
+                    Dim cmsColumnHidden As New System.Windows.Forms.ContextMenuStrip With {.Tag = dgv}
                     AddHandler cmsColumnHidden.Opening, AddressOf cmsColumn_Opening
                     ' Only columns visible at setup get a menu item, so a column hidden at this
                     ' point can never be toggled later.
@@ -71,7 +72,8 @@ Module modDGVEvents
                         End If
                     Next
                     ' The order is fixed: index 0 is the header menu and index 1 the cell menu, as
-                    ' read by dgv_MouseDown.
+                    ' read by dgv_MouseDown. Each menu keeps its grid in its own Tag, which its
+                    ' handlers read.
                     .Tag = New ContextMenuStrip() {cmsColumnHidden, _
                                                     cmsDGVCopy}
                 End With
@@ -89,7 +91,7 @@ Module modDGVEvents
     ''' </summary>
     Private Sub cmsDGVCopy_Opening(cms As ContextMenuStrip, e As System.ComponentModel.CancelEventArgs)
         Dim mnuColumnCopy As System.Windows.Forms.ToolStripMenuItem = CType(cms.Items("mnuCellCopy"), ToolStripMenuItem)
-        Dim dgv As DataGridView = CType(cms.SourceControl, DataGridView)
+        Dim dgv As DataGridView = CType(cms.Tag, DataGridView)
         Dim dgvCellValue As Object = dgv.CurrentCell.Value
 		Select Case dgvCellValue.GetType()
 			Case GetType(String), GetType(DateTime), GetType(Integer), GetType(Boolean), GetType(Byte)
@@ -102,7 +104,7 @@ Module modDGVEvents
     Private Sub mnuCopy_Click(item As System.Windows.Forms.ToolStripMenuItem, e As EventArgs)
         Try
             Dim result As String = String.Empty
-            Dim dgv As DataGridView = CType(CType(item.Owner, ContextMenuStrip).SourceControl, DataGridView)
+            Dim dgv As DataGridView = CType(CType(item.Owner, ContextMenuStrip).Tag, DataGridView)
             Dim cValue As Object = dgv.CurrentCell.Value
             Dim myColumn As DataGridViewColumn = dgv.Columns(dgv.CurrentCell.ColumnIndex)
             ' A combo column stores the key, so copy looks up the row whose ValueMember matches
@@ -142,7 +144,7 @@ Module modDGVEvents
     ''' </summary>
     Private Sub mnuColumn_CheckedChanged(item As ToolStripMenuItem, e As EventArgs)
         CType(item.Tag, DataGridViewColumn).Visible = item.Checked
-        Dim dgv As DataGridView = CType(CType(item.Owner, ContextMenuStrip).SourceControl, DataGridView)
+        Dim dgv As DataGridView = CType(CType(item.Owner, ContextMenuStrip).Tag, DataGridView)
         dgv.CurrentCell = dgv.Item(FirstVisibleColumn(dgv), dgv.SelectedRows(0).Index)
     End Sub
 
@@ -151,8 +153,8 @@ Module modDGVEvents
     ''' Otherwise every item is re-enabled.
     ''' </summary>
     Private Sub cmsColumn_Opening(cms As ContextMenuStrip, e As System.ComponentModel.CancelEventArgs)
-        Dim dgv As DataGridView = CType(cms.SourceControl, DataGridView)
-        If dgv.Columns.GetColumnCount(DataGridViewElementStates.Visible).Equals(1) Then
+        Dim dgv As DataGridView = CType(cms.Tag, DataGridView)
+        If dgv.Columns.Cast(Of DataGridViewColumn).Count(Function(c) c.Visible).Equals(1) Then
             CType(dgv.Columns(FirstVisibleColumn(dgv)).Tag, ToolStripMenuItem).Enabled = False
         Else
             For i As Integer = 0 To cms.Items.Count - 1
@@ -249,15 +251,15 @@ Module modDGVEvents
     End Sub
 
     ''' <summary>
-    ''' GetFirstColumn and GetLastColumn return Nothing when no column is visible, so both functions
-    ''' need at least one visible column.
+    ''' First and Last throw when no column is visible, so both functions need at least one visible
+    ''' column. Columns cannot be reordered, so index order is display order.
     ''' </summary>
     Public Function FirstVisibleColumn(ByVal dgv As DataGridView) As Integer
-        Return dgv.Columns.GetFirstColumn(DataGridViewElementStates.Visible).Index
+        Return dgv.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.Visible).Index
     End Function
 
     Public Function LastVisibleColumn(ByVal dgv As DataGridView) As Integer
-        Return dgv.Columns.GetLastColumn(DataGridViewElementStates.Visible, DataGridViewElementStates.None).Index
+        Return dgv.Columns.Cast(Of DataGridViewColumn).Last(Function(c) c.Visible).Index
     End Function
 
 #End Region

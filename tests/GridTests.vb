@@ -1,0 +1,58 @@
+Public Class GridTests
+    Inherits WindowTest
+
+    Private Function Menus() As ContextMenuStrip()
+        Return CType(f.dgvMoves.Tag, ContextMenuStrip())
+    End Function
+
+    ''' <summary>Right-clicks the grid's cell (or, for row -1, its column header), then clicks the
+    ''' menu item given.</summary>
+    Private Sub MenuClick(column As Integer, row As Integer, item As String)
+        Dim r As Rectangle = If(row < 0, f.dgvMoves.GetColumnDisplayRectangle(column, False), f.dgvMoves.GetCellDisplayRectangle(column, row, False))
+        Click(f.dgvMoves, New Point(r.X + 5, If(row < 0, f.dgvMoves.ColumnHeadersHeight \ 2, r.Y + r.Height \ 2)), 3)
+        Dim menu As ContextMenuStrip = Menus()(If(row < 0, 0, 1))
+        Assert.True(menu.Visible)
+        Dim i As ToolStripItem = menu.Items(item)
+        If i.Enabled Then Click(menu, New Point(i.Bounds.X + i.Bounds.Width \ 2, i.Bounds.Y + i.Bounds.Height \ 2)) Else menu.Close()
+    End Sub
+
+    <Fact>
+    Public Sub HeaderMenuHidesAndShowsColumnsButNeverTheLast()
+        Open(Rom(Gold))
+        MenuClick(0, -1, "mnuOffset")
+        Assert.False(f.colOffset.Visible)
+        Assert.Equal(1, f.dgvMoves.CurrentCell.ColumnIndex)
+        MenuClick(1, -1, "mnuLevel")
+        MenuClick(2, -1, "mnuMove")
+        Assert.True(f.colMove.Visible)
+        Assert.False(Menus()(0).Items("mnuMove").Enabled)
+        MenuClick(2, -1, "mnuOffset")
+        Assert.True(f.colOffset.Visible)
+        Assert.Equal(0, f.dgvMoves.CurrentCell.ColumnIndex)
+        MenuClick(2, -1, "mnuLevel")
+        Assert.True(Menus()(0).Items.Cast(Of ToolStripItem).All(Function(i) i.Enabled))
+    End Sub
+
+    <Fact>
+    Public Sub CellMenuCopiesTheCell()
+        Open(Rom(Gold))
+        MenuClick(2, 1, "mnuCellCopy")
+        Assert.Equal("Growl", Clipboard.GetText())
+    End Sub
+
+    <Fact>
+    Public Sub LeftAndRightWrapBetweenTheVisibleColumns()
+        Open(Rom(Gold))
+        f.colOffset.Visible = False
+        Dim visited As New List(Of Integer)
+        AddHandler f.dgvMoves.CurrentCellChanged, Sub() visited.Add(f.dgvMoves.CurrentCell.ColumnIndex)
+        ' Mono's grid takes its own step after the handler, whatever e.Handled says, so the
+        ' handler's wrap is the first move and not always the last.
+        For Each k In {Tuple.Create(1, "Left", 2), Tuple.Create(2, "Right", 1)}
+            f.dgvMoves.CurrentCell = f.dgvMoves(k.Item1, 0)
+            visited.Clear()
+            Keys(f.dgvMoves, k.Item2)
+            Assert.Equal(k.Item3, visited(0))
+        Next
+    End Sub
+End Class
