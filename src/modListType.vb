@@ -139,7 +139,7 @@ Module modListType
                 ' value.
                 If dgv(dgv.CurrentCell.ColumnIndex, i).Value.ToString.Trim.Length >= input.Length Then
                     If dgv(dgv.CurrentCell.ColumnIndex, i).Value.ToString.Trim.ToLower.Substring(0, input.Length) = input.ToLower Then
-                        dgv(dgv.CurrentCell.ColumnIndex, i).Selected = True
+                        dgv.CurrentCell = dgv(dgv.CurrentCell.ColumnIndex, i)
                         Exit For
                     End If
                 End If
@@ -167,7 +167,7 @@ Module modListType
     Private Function IsFoundDGV(ByVal dgv As DataGridView, ByVal start As Integer, ByVal length As Integer, ByVal letter As String) As Boolean
         For i As Integer = start To length
             If dgv(dgv.CurrentCell.ColumnIndex, i).Value.ToString.Trim.ToLower.Substring(0, 1) = letter.ToLower Then
-                dgv(dgv.CurrentCell.ColumnIndex, i).Selected = True
+                dgv.CurrentCell = dgv(dgv.CurrentCell.ColumnIndex, i)
                 Return True
             End If
         Next
@@ -204,6 +204,10 @@ Module modListType
             ' Moving by keys starts a fresh search from the new position.
             Case Keys.Home, Keys.End, Keys.Left, Keys.Right, Keys.Up, Keys.Down, Keys.Escape
                 LBGotFocus(sender, e)
+            ' Mono's ListBox runs a search of its own on an unhandled KeyDown, before LBKeyPress
+            ' searches on from where it left the selection.
+            Case Else
+                If TypeOf sender Is ListBox AndAlso Char.IsLetterOrDigit(ChrW(e.KeyCode)) Then e.Handled = True
         End Select
     End Sub
 

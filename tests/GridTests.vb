@@ -10,10 +10,7 @@ Public Class GridTests
     Private Sub MenuClick(column As Integer, row As Integer, item As String)
         Dim r As Rectangle = If(row < 0, f.dgvMoves.GetColumnDisplayRectangle(column, False), f.dgvMoves.GetCellDisplayRectangle(column, row, False))
         Click(f.dgvMoves, New Point(r.X + 5, If(row < 0, f.dgvMoves.ColumnHeadersHeight \ 2, r.Y + r.Height \ 2)), 3)
-        Dim menu As ContextMenuStrip = Menus()(If(row < 0, 0, 1))
-        Assert.True(menu.Visible)
-        Dim i As ToolStripItem = menu.Items(item)
-        If i.Enabled Then Click(menu, New Point(i.Bounds.X + i.Bounds.Width \ 2, i.Bounds.Y + i.Bounds.Height \ 2)) Else menu.Close()
+        Choose(Menus()(If(row < 0, 0, 1)), item)
     End Sub
 
     <Fact>

@@ -22,14 +22,14 @@ Friend Module Harness
 
     ''' <summary>
     ''' Zeros past the last offset, the signature at byte 308, and each list given as {offset,
-    ''' level, move, ...}. Entries 0 and 1, which OpenROM lists, always hold moves: (1, Tackle),
-    ''' (4, Growl), (7, Leech Seed) and (1, Tackle).
+    ''' level, move, ...}. The entries that OpenROM and the tests list hold moves: entry 0 (1,
+    ''' Tackle), (4, Growl), (7, Leech Seed); entries 1, 3 and 4 (1, Tackle).
     ''' </summary>
     Public Function Rom(signature As String, ParamArray lists As Integer()()) As String
         Dim shift As Integer = If(signature = Crystal, -524, 0)
         Dim b(278199) As Byte
         Text.Encoding.ASCII.GetBytes(signature).CopyTo(b, 308)
-        For Each l In {New Integer() {272823 + shift, 1, 33, 4, 45, 7, 73}, New Integer() {272850 + shift, 1, 33}}.Concat(lists)
+        For Each l In New Integer()() {({272823 + shift, 1, 33, 4, 45, 7, 73}), ({272850 + shift, 1, 33}), ({272911 + shift, 1, 33}), ({272936 + shift, 1, 33})}.Concat(lists)
             For i As Integer = 1 To l.Length - 1
                 b(l(0) + i - 1) = CByte(l(i))
             Next
@@ -53,7 +53,8 @@ Friend Module Harness
     End Function
 
     Public Sub Close(f As Form)
-        f.Close() : Owned.Remove(f) : tmr.Stop()
+        If Not f.IsDisposed Then f.Close()
+        Owned.Remove(f) : tmr.Stop()
     End Sub
 
     ''' <summary>Runs the message loop until done answers True, or for a short while.</summary>
@@ -76,6 +77,13 @@ Friend Module Harness
         Dim at As Point = c.PointToScreen(If(p, New Point(c.Width \ 2, c.Height \ 2)))
         Process.Start("xdotool", String.Format("mousemove {0} {1} click {2}", at.X, at.Y, button)).WaitForExit()
         Pump()
+    End Sub
+
+    ''' <summary>Clicks the item of the open menu, or closes the menu when the item is disabled.</summary>
+    Public Sub Choose(menu As ToolStrip, item As String)
+        Assert.True(menu.Visible)
+        Dim i As ToolStripItem = menu.Items(item)
+        If i.Enabled Then Click(menu, New Point(i.Bounds.X + i.Bounds.Width \ 2, i.Bounds.Y + i.Bounds.Height \ 2)) Else CType(menu, ToolStripDropDown).Close()
     End Sub
 
     Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
