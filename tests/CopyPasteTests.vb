@@ -4,8 +4,7 @@ Public Class CopyPasteTests
     ''' <summary>Right-clicks the selected entry of the list and chooses the menu item.</summary>
     Private Sub ListMenu(item As String, ParamArray answers As String())
         Array.ForEach(answers, AddressOf Harness.Answers.Enqueue)
-        Dim r As Rectangle = f.lstPk.GetItemRectangle(f.lstPk.SelectedIndex)
-        Click(f.lstPk, New Point(r.X + 20, r.Y + r.Height \ 2), 3)
+        Click(f.lstPk, f.lstPk.GetItemRectangle(f.lstPk.SelectedIndex), 3)
         Choose(f.lstPk.ContextMenuStrip, item)
     End Sub
 
@@ -68,7 +67,7 @@ Public Class OwnFormTests
     End Sub
 
     Private Sub Menu(c As Control, item As String)
-        Click(c, New Point(10, 10), 3)
+        Click(c, , 3)
         Choose(c.ContextMenuStrip, item)
     End Sub
 

@@ -1,21 +1,16 @@
 Public Class EditTests
     Inherits WindowTest
 
-    Private Sub ClickCell(column As Integer, row As Integer)
-        Dim r As Rectangle = If(row < 0, f.dgvMoves.GetColumnDisplayRectangle(column, False), f.dgvMoves.GetCellDisplayRectangle(column, row, False))
-        Click(f.dgvMoves, New Point(r.X + r.Width \ 2, If(row < 0, f.dgvMoves.ColumnHeadersHeight \ 2, r.Y + r.Height \ 2)))
-    End Sub
-
     <Fact>
     Public Sub PickingARowShowsItsMoveAndLevel()
         Open(Rom(Gold))
-        ClickCell(2, 1)
+        Click(f.dgvMoves, Cell(2, 1))
         Assert.Equal({"Growl", "4"}, {f.cboList.Text, f.nudLv.Text})
         Keys(f.dgvMoves, "Down")
         Assert.Equal({"Leech Seed", "7"}, {f.cboList.Text, f.nudLv.Text})
         ' Sorted by move name, the rows no longer follow the offsets.
-        ClickCell(2, -1)
-        ClickCell(2, 2)
+        Click(f.dgvMoves, Cell(2, -1))
+        Click(f.dgvMoves, Cell(2, 2))
         Assert.Equal({"Tackle", "1"}, {f.cboList.Text, f.nudLv.Text})
         Assert.False(f.btnSave.Enabled)
     End Sub

@@ -8,8 +8,7 @@ Public Class GridTests
     ''' <summary>Right-clicks the grid's cell (or, for row -1, its column header), then clicks the
     ''' menu item given.</summary>
     Private Sub MenuClick(column As Integer, row As Integer, item As String)
-        Dim r As Rectangle = If(row < 0, f.dgvMoves.GetColumnDisplayRectangle(column, False), f.dgvMoves.GetCellDisplayRectangle(column, row, False))
-        Click(f.dgvMoves, New Point(r.X + 5, If(row < 0, f.dgvMoves.ColumnHeadersHeight \ 2, r.Y + r.Height \ 2)), 3)
+        Click(f.dgvMoves, Cell(column, row), 3)
         Choose(Menus()(If(row < 0, 0, 1)), item)
     End Sub
 

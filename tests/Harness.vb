@@ -10,6 +10,7 @@ Friend Module Harness
     Public Dialogs As New List(Of String)
     ''' <summary>Typed into the next dialogs' focused control before their accept button is pressed.</summary>
     Public Answers As New Queue(Of String)
+    ''' <summary>The tests' own windows, and dialogs being answered: the timer leaves them be.</summary>
     Public Owned As New List(Of Form)
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "gsc-tests")
     Private WithEvents tmr As New Timer With {.Interval = 50}
@@ -72,9 +73,10 @@ Friend Module Harness
         Pump()
     End Sub
 
-    ''' <summary>Clicks c with the mouse button given, at point p of c or at its centre.</summary>
-    Public Sub Click(c As Control, Optional p As Point? = Nothing, Optional button As Integer = 1)
-        Dim at As Point = c.PointToScreen(If(p, New Point(c.Width \ 2, c.Height \ 2)))
+    ''' <summary>Clicks c with the mouse button given, in the middle of its part r or of all of it.</summary>
+    Public Sub Click(c As Control, Optional r As Rectangle? = Nothing, Optional button As Integer = 1)
+        Dim part As Rectangle = If(r, c.ClientRectangle)
+        Dim at As Point = c.PointToScreen(New Point(part.X + part.Width \ 2, part.Y + part.Height \ 2))
         Process.Start("xdotool", String.Format("mousemove {0} {1} click {2}", at.X, at.Y, button)).WaitForExit()
         Pump()
     End Sub
@@ -83,7 +85,7 @@ Friend Module Harness
     Public Sub Choose(menu As ToolStrip, item As String)
         Assert.True(menu.Visible)
         Dim i As ToolStripItem = menu.Items(item)
-        If i.Enabled Then Click(menu, New Point(i.Bounds.X + i.Bounds.Width \ 2, i.Bounds.Y + i.Bounds.Height \ 2)) Else CType(menu, ToolStripDropDown).Close()
+        If i.Enabled Then Click(menu, i.Bounds) Else CType(menu, ToolStripDropDown).Close()
     End Sub
 
     Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
@@ -126,6 +128,11 @@ Public MustInherit Class WindowTest
         Answers.Enqueue(file)
         Keys(f, "ctrl+o")
     End Sub
+
+    ''' <summary>The grid's cell, or for row -1 its column header.</summary>
+    Protected Function Cell(column As Integer, row As Integer) As Rectangle
+        Return f.dgvMoves.GetCellDisplayRectangle(column, row, False)
+    End Function
 
     ''' <summary>The grid's rows as "offset level move".</summary>
     Protected Function Rows() As String()

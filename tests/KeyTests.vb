@@ -9,8 +9,7 @@ Public Class KeyTests
         Keys(f.lstPk, "c")
         Assert.Equal("Charmeleon", f.lstPk.Text)
         f.lstPk.SelectedIndex = 0
-        Dim r As Rectangle = f.dgvMoves.GetCellDisplayRectangle(2, 0, False)
-        Click(f.dgvMoves, New Point(r.X + 5, r.Y + 5))
+        Click(f.dgvMoves, Cell(2, 0))
         Keys(f.dgvMoves, "g")
         Assert.Equal({"Growl", "4"}, {f.cboList.Text, f.nudLv.Text})
         Keys(f.dgvMoves, "g")

@@ -22,8 +22,7 @@ Public Class MenuTests
 
     <Fact>
     Public Sub AboutShowsItsMessage()
-        Dim about As Rectangle = f.mnuAbout.Bounds
-        Click(f.MenuStrip1, New Point(about.X + about.Width \ 2, about.Y + about.Height \ 2))
+        Click(f.MenuStrip1, f.mnuAbout.Bounds)
         Assert.Matches("^About this tool: .* developed by ", Assert.Single(Dialogs))
     End Sub
 
