@@ -75,7 +75,7 @@ Module modListOrCombo
                             ' In an editable combo, Left at the start of the text moves the caret
                             ' to the end rather than changing item. In a DropDownList, Left wraps
                             ' like Up.
-                            If .SelectionLength = 0 AndAlso Not e.Shift AndAlso .SelectionStart = 0 Then .SelectionStart = .SelectedItem.ToString.Length : e.Handled = True
+                            If .SelectionLength = 0 AndAlso Not e.Shift AndAlso .SelectionStart = 0 Then .SelectionStart = .Text.Length : e.Handled = True
                         Else
                             ComboHandler(sender, e, 0, combo.Items.Count - 1)
                         End If
@@ -85,7 +85,7 @@ Module modListOrCombo
                         If Not .DropDownStyle = ComboBoxStyle.DropDownList Then
                             ' In an editable combo, Right at the end of the text moves the caret
                             ' to the start. In a DropDownList, Right wraps like Down.
-                            If .SelectionLength = 0 AndAlso Not e.Shift AndAlso .SelectionStart = .SelectedItem.ToString.Length Then .SelectionStart = 0 : e.Handled = True
+                            If .SelectionLength = 0 AndAlso Not e.Shift AndAlso .SelectionStart = .Text.Length Then .SelectionStart = 0 : e.Handled = True
                         Else
                             ComboHandler(sender, e, combo.Items.Count - 1, 0)
                         End If

@@ -34,6 +34,11 @@ Public Class KeyTests
         f.cboList.SelectionStart = 0
         Keys(f.cboList, "Home")
         Assert.Equal("Pound", f.cboList.Text)
+        ' On typed text that names no item, Right at its end and Left at its start wrap the caret.
+        Keys(f.cboList, "ctrl+a", "z", "z", "z", "Right")
+        Assert.Equal(0, f.cboList.SelectionStart)
+        Keys(f.cboList, "Left")
+        Assert.Equal(3, f.cboList.SelectionStart)
     End Sub
 
     <Fact>
