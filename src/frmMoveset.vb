@@ -181,6 +181,8 @@ Public Class frmMoveset
         ' nudLv from the grid, so the user's picks are kept here and put back after the sort.
         selIndex = cboList.SelectedIndex
         Dim currentLv As Decimal = nudLv.Value
+        ' A row deselected by Ctrl+click is still the current one, and the edit goes there.
+        If dgvMoves.SelectedRows.Count = 0 Then dgvMoves.CurrentRow.Selected = True
         rowIndex = dgvMoves.SelectedRows(0).Index
         dgvMoves.Sort(dgvMoves.Columns(0), ListSortDirection.Ascending)
         dgvMoves.CurrentCell = dgvMoves(dgvMoves.CurrentCell.ColumnIndex, dgvMoves.SelectedRows(0).Index)

@@ -87,13 +87,13 @@ Module modDGVEvents
 #Region "ContextMenuStrip"
     ''' <summary>
     ''' Copy is enabled only for the value types that mnuCopy_Click can turn into text. Any other
-    ''' type, such as DBNull, disables it.
+    ''' type, such as DBNull, or no value at all disables it.
     ''' </summary>
     Private Sub cmsDGVCopy_Opening(cms As ContextMenuStrip, e As System.ComponentModel.CancelEventArgs)
         Dim mnuColumnCopy As System.Windows.Forms.ToolStripMenuItem = CType(cms.Items("mnuCellCopy"), ToolStripMenuItem)
         Dim dgv As DataGridView = CType(cms.Tag, DataGridView)
         Dim dgvCellValue As Object = dgv.CurrentCell.Value
-		Select Case dgvCellValue.GetType()
+		Select Case dgvCellValue?.GetType()
 			Case GetType(String), GetType(DateTime), GetType(Integer), GetType(Boolean), GetType(Byte)
 				mnuColumnCopy.Enabled = True
 			Case Else
@@ -139,13 +139,13 @@ Module modDGVEvents
 
     ''' <summary>
     ''' Shows or hides the column through the Tag link. Then the current cell moves to the first
-    ''' visible column of the selected row, so it never rests on a hidden column. This needs at
-    ''' least one selected row.
+    ''' visible column of the selected row, so it never rests on a hidden column. With no selected
+    ''' row (no rows, or the row deselected by Ctrl+click) the current cell is left where it is.
     ''' </summary>
     Private Sub mnuColumn_CheckedChanged(item As ToolStripMenuItem, e As EventArgs)
         CType(item.Tag, DataGridViewColumn).Visible = item.Checked
         Dim dgv As DataGridView = CType(CType(item.Owner, ContextMenuStrip).Tag, DataGridView)
-        dgv.CurrentCell = dgv.Item(FirstVisibleColumn(dgv), dgv.SelectedRows(0).Index)
+        If dgv.SelectedRows.Count > 0 Then dgv.CurrentCell = dgv.Item(FirstVisibleColumn(dgv), dgv.SelectedRows(0).Index)
     End Sub
 
     ''' <summary>
@@ -210,6 +210,7 @@ Module modDGVEvents
 	''' for the same key.
 	''' </summary>
 	Private Sub dgv_KeyDown(ByVal dgv As DataGridView, ByVal e As KeyEventArgs)
+		If dgv.RowCount = 0 Then Exit Sub
 		Select Case e.KeyCode
 			Case Keys.End
 				If e.Control Then

@@ -50,15 +50,18 @@ Public Class OwnFormTests
     Private ReadOnly dtpDate As New DateTimePicker With {.Format = DateTimePickerFormat.Short, .Value = New Date(2000, 1, 1)}
     Private ReadOnly dtpTime As New DateTimePicker With {.Format = DateTimePickerFormat.Time, .Top = 30}
     Private ReadOnly cbo As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Top = 60}
+    Private ReadOnly dgv As New DataGridView With {.Top = 150, .Height = 100}
     Private ReadOnly f As New Form
 
     Public Sub New()
         cbo.Items.AddRange({"Pound", "Tackle", " pound ", "Growl"})
         Dim pnl As New Panel With {.Dock = DockStyle.Fill}
-        pnl.Controls.AddRange({text, nud, dtpDate, dtpTime, cbo})
+        pnl.Controls.AddRange({text, nud, dtpDate, dtpTime, cbo, dgv})
         nud.Top = 90 : text.Top = 120
+        dgv.Columns.Add("colValue", "Value")
         f.Controls.Add(pnl)
         modCopyPaste.CopyPasteOnControls(f)
+        modDGVEvents.DGVEvents(f)
         Show(f)
     End Sub
 
@@ -96,6 +99,16 @@ Public Class OwnFormTests
         Clipboard.SetText("10:20:30")
         Menu(dtpTime, "mnuPaste")
         Assert.Equal(New TimeSpan(10, 20, 30), dtpTime.Value.TimeOfDay)
+    End Sub
+
+    <Fact>
+    Public Sub GridKeysBearNoRowsAndTheCellMenuACellWithNoValue()
+        Keys(dgv, "Up", "Down", "ctrl+End")
+        dgv.Rows.Add()
+        Click(dgv, dgv.GetCellDisplayRectangle(0, 0, False), 3)
+        Dim menu As ContextMenuStrip = CType(dgv.Tag, ContextMenuStrip())(1)
+        Assert.False(menu.Items("mnuCellCopy").Enabled)
+        Choose(menu, "mnuCellCopy")
     End Sub
 
     <Fact>

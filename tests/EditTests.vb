@@ -15,10 +15,11 @@ Public Class EditTests
         Assert.False(f.btnSave.Enabled)
     End Sub
 
-    ''' <summary>Picks Growl's row, makes it (level, move) and saves with the keys given, or by
-    ''' clicking Save game.</summary>
+    ''' <summary>Picks Growl's row (and with "ctrl" deselects it by Ctrl+click), makes it (level,
+    ''' move) and saves with the keys given, or by clicking Save game.</summary>
     Private Sub Edit(level As Integer, move As Integer, ParamArray save As String())
         Keys(f.dgvMoves, "Home", "Down")
+        If save.Contains("ctrl") Then Click(f.dgvMoves, Cell(2, 1), , "ctrl") : Assert.Empty(f.dgvMoves.SelectedRows)
         f.cboList.SelectedIndex = move - 1
         f.nudLv.Value = level
         Assert.True(f.btnSave.Enabled)
@@ -36,7 +37,7 @@ Public Class EditTests
         Dim file As String = Rom(Gold)
         Open(file)
         Dim expected As Byte() = IO.File.ReadAllBytes(file)
-        For Each how In {({"click"}), ({"Return"}), ({"ctrl+s"})}
+        For Each how In {({"click"}), ({"Return"}), ({"ctrl+s"}), ({"ctrl", "click"})}
             Dim level As Integer = expected(272825) + 1, move As Integer = expected(272826) + 1
             Edit(level, move, how)
             expected(272825) = level : expected(272826) = move

@@ -27,6 +27,13 @@ Public Class GridTests
         Assert.Equal(0, f.dgvMoves.CurrentCell.ColumnIndex)
         MenuClick(2, -1, "mnuLevel")
         Assert.True(Menus()(0).Items.Cast(Of ToolStripItem).All(Function(i) i.Enabled))
+        ' With the row deselected by Ctrl+click.
+        Click(f.dgvMoves, Cell(2, f.dgvMoves.CurrentRow.Index), , "ctrl")
+        Assert.Empty(f.dgvMoves.SelectedRows)
+        MenuClick(2, -1, "mnuLevel")
+        Assert.False(f.colLevel.Visible)
+        MenuClick(2, -1, "mnuLevel")
+        Assert.True(f.colLevel.Visible)
     End Sub
 
     <Fact>

@@ -73,11 +73,14 @@ Friend Module Harness
         Pump()
     End Sub
 
-    ''' <summary>Clicks c with the mouse button given, in the middle of its part r or of all of it.</summary>
-    Public Sub Click(c As Control, Optional r As Rectangle? = Nothing, Optional button As Integer = 1)
+    ''' <summary>Clicks c with the mouse button given, in the middle of its part r or of all of it,
+    ''' holding the key held down if one is given.</summary>
+    Public Sub Click(c As Control, Optional r As Rectangle? = Nothing, Optional button As Integer = 1, Optional held As String = Nothing)
         Dim part As Rectangle = If(r, c.ClientRectangle)
         Dim at As Point = c.PointToScreen(New Point(part.X + part.Width \ 2, part.Y + part.Height \ 2))
+        If held IsNot Nothing Then Process.Start("xdotool", "keydown " & held).WaitForExit() : Pump()
         Process.Start("xdotool", String.Format("mousemove {0} {1} click {2}", at.X, at.Y, button)).WaitForExit()
+        If held IsNot Nothing Then Pump() : Process.Start("xdotool", "keyup " & held).WaitForExit()
         Pump()
     End Sub
 
