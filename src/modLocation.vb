@@ -25,8 +25,9 @@ Module modLocation
 #Region "Event"
 
     Private Sub FormClose(ByVal sender As System.Windows.Forms.Form, ByVal e As System.Windows.Forms.FormClosingEventArgs)
-        SaveSetting(sender.ProductName, "Location", sender.Name & "Left", sender.Left.ToString)
-        SaveSetting(sender.ProductName, "Location", sender.Name & "Top", sender.Top.ToString)
+        ' RestoreBounds keeps the on-screen position of a form closed while minimized.
+        SaveSetting(sender.ProductName, "Location", sender.Name & "Left", sender.RestoreBounds.Left.ToString)
+        SaveSetting(sender.ProductName, "Location", sender.Name & "Top", sender.RestoreBounds.Top.ToString)
     End Sub
 
 #End Region
