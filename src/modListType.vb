@@ -87,7 +87,7 @@ Module modListType
         Dim item As String
         ' A new search starts when no key is pending or the same single letter is pressed again,
         ' so repeating a letter steps through the items that begin with it.
-        If lastLetter = String.Empty OrElse (input.Length = 1 AndAlso e.KeyChar.ToString = lastLetter.ToLower) Then
+        If lastLetter = String.Empty OrElse (input.Length = 1 AndAlso e.KeyChar.ToString.ToLower = lastLetter.ToLower) Then
             input = e.KeyChar.ToString
             ' Searches after the current item, then wraps. With 10 items and item 6 selected,
             ' items 7 to 9 are tried, then 0 to 5. With item 0 selected, 1 to 9 are tried, then 0.
@@ -127,7 +127,7 @@ Module modListType
         ' Unlike the list and combo box, only accepted keys are marked handled here.
         e.Handled = True
 
-        If lastLetter = String.Empty OrElse (input.Length = 1 AndAlso e.KeyChar.ToString = lastLetter.ToLower) Then
+        If lastLetter = String.Empty OrElse (input.Length = 1 AndAlso e.KeyChar.ToString.ToLower = lastLetter.ToLower) Then
             input = e.KeyChar.ToString
             If Not IsFoundDGV(dgv, dgv.CurrentRow.Index + 1, dgv.RowCount - 1, e.KeyChar.ToString) Then
                 IsFoundDGV(dgv, 0, dgv.CurrentRow.Index - If(dgv.CurrentRow.Index > 0, 1, 0), e.KeyChar.ToString)
@@ -225,7 +225,7 @@ Module modListType
         End If
 
         Dim item As String
-        If lastLetter = String.Empty OrElse (input.Length = 1 AndAlso e.KeyChar.ToString = lastLetter.ToLower) Then
+        If lastLetter = String.Empty OrElse (input.Length = 1 AndAlso e.KeyChar.ToString.ToLower = lastLetter.ToLower) Then
             input = e.KeyChar.ToString
             If Not IsFoundLB(lst, lst.SelectedIndex + 1, lst.Items.Count - 1, e.KeyChar.ToString) Then
                 IsFoundLB(lst, 0, lst.SelectedIndex - If(lst.SelectedIndex > 0, 1, 0), e.KeyChar.ToString)
