@@ -9,8 +9,6 @@ Module modCopyPaste
 
         For Each c As Control In cp.Controls
 
-            Dim n As String = c.Name
-
             ' Children are handled first so controls nested in panels and group boxes are wired
             ' too. Each call adds handlers again, so call this once per control tree.
             If c.HasChildren Then
@@ -166,9 +164,8 @@ Module modCopyPaste
                     cbo.SelectedIndex = itemIndex
                 End If
             ElseIf TypeOf c Is DateTimePicker Then
-                Dim s As String = txt
                 Dim d As Date
-                If Date.TryParse(s, d) = True Then
+                If Date.TryParse(txt, d) = True Then
                     Dim dtp As DateTimePicker = DirectCast(c, DateTimePicker)
                     ' Setting Value outside MinDate to MaxDate throws, so out-of-range dates are
                     ' ignored.
@@ -408,9 +405,9 @@ Module modCopyPaste
 
             If TypeOf c Is ComboBox Then
                 ' The number is 1-based, so no selection shows Item 0.
-                MessageBox.Show("Item " & CInt(DirectCast(c, ComboBox).SelectedIndex + 1).ToString, "Item number", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Item " & (DirectCast(c, ComboBox).SelectedIndex + 1).ToString, "Item number", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
-                MessageBox.Show("Item " & CInt(DirectCast(c, ListBox).SelectedIndex + 1).ToString, "Item number", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("Item " & (DirectCast(c, ListBox).SelectedIndex + 1).ToString, "Item number", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
         End Try

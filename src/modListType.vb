@@ -29,17 +29,15 @@ Module modListType
             If TypeOf ctrl Is ComboBox AndAlso DirectCast(ctrl, ComboBox).DropDownStyle <> ComboBoxStyle.DropDownList Then Continue For
             If TypeOf ctrl Is DataGridView AndAlso DirectCast(ctrl, DataGridView).ReadOnly = False Then Continue For
 
-            Dim list1 As Type = ctrl.GetType()
             ' Only the exact type matches, so controls derived from ListBox, ComboBox or
             ' DataGridView are not wired.
-            Select Case list1
+            Select Case ctrl.GetType()
                 Case GetType(ListBox), GetType(DataGridView), GetType(ComboBox)
                     AddHandler ctrl.GotFocus, AddressOf LBGotFocus
                     AddHandler ctrl.KeyDown, AddressOf LBKeyDown
             End Select
 
-            Dim list2 As Type = ctrl.GetType
-            Select Case list2
+            Select Case ctrl.GetType()
                 Case GetType(ListBox)
                     AddHandler ctrl.KeyPress, AddressOf LBKeyPress
                 Case GetType(DataGridView)

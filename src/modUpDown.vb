@@ -38,14 +38,11 @@ Module modUpDown
 #Region "Helper"
 
     Public Sub UpDownWrap(ByVal ctrlParent As Control)
-        Dim nud As NumericUpDown
-
         For Each ctrl As Control In ctrlParent.Controls
             If ctrl.HasChildren Then UpDownWrap(ctrl)
 
             If TypeOf ctrl Is NumericUpDown Then
-                nud = DirectCast(ctrl, NumericUpDown)
-                SetNumUpDown(nud)
+                SetNumUpDown(DirectCast(ctrl, NumericUpDown))
             End If
         Next
     End Sub
