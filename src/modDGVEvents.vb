@@ -90,14 +90,14 @@ Module modDGVEvents
     ''' type, such as DBNull, or no value at all disables it.
     ''' </summary>
     Private Sub cmsDGVCopy_Opening(cms As ContextMenuStrip, e As System.ComponentModel.CancelEventArgs)
-        Dim mnuColumnCopy As System.Windows.Forms.ToolStripMenuItem = CType(cms.Items("mnuCellCopy"), ToolStripMenuItem)
+        Dim mnuCellCopy As System.Windows.Forms.ToolStripMenuItem = CType(cms.Items("mnuCellCopy"), ToolStripMenuItem)
         Dim dgv As DataGridView = CType(cms.Tag, DataGridView)
         Dim dgvCellValue As Object = dgv.CurrentCell.Value
 		Select Case dgvCellValue?.GetType()
 			Case GetType(String), GetType(DateTime), GetType(Integer), GetType(Boolean), GetType(Byte)
-				mnuColumnCopy.Enabled = True
+				mnuCellCopy.Enabled = True
 			Case Else
-				mnuColumnCopy.Enabled = False
+				mnuCellCopy.Enabled = False
 		End Select
     End Sub
 
@@ -128,8 +128,7 @@ Module modDGVEvents
                     Case GetType(String), GetType(Int32), GetType(Boolean), GetType(Byte)
                         result = cValue.ToString()
                     Case GetType(DateTime)
-                        Dim date1 As DateTime = DateTime.Parse(CStr(dgv.CurrentCell.Value))
-                        result = date1.ToShortDateString
+                        result = CDate(cValue).ToShortDateString
                 End Select
             End If
             Clipboard.Clear() : Clipboard.SetText(result)
