@@ -123,7 +123,7 @@ Public Class frmMoveset
                 cboList.SelectedItem = dgvMoves(2, dgvMoves.CurrentCell.RowIndex).Value
                 ' The level is read from the same row as the move, whatever the grid's sort.
                 Dim currentLv As Integer = dgvMoves(1, dgvMoves.CurrentCell.RowIndex).Value
-                nudLv.Value = Decimal.Parse(currentLv)
+                nudLv.Value = currentLv
                 ' Setting cboList and nudLv fires EnableButton, so Save is switched off again; no
                 ' edit has been made yet.
                 If btnSave.Enabled Then btnSave.Enabled = False
@@ -192,7 +192,7 @@ Public Class frmMoveset
         Dim offset As Integer = Integer.Parse(dgvMoves(0, dgvMoves.CurrentCell.RowIndex).Value, NumberStyles.HexNumber)
         ' nudLv's minimum is 1, so a level is never written as "00", which the reader takes as the
         ' end of the list.
-        romBytes(offset) = Integer.Parse(nudLv.Value).ToString("X2")
+        romBytes(offset) = CInt(nudLv.Value).ToString("X2")
         ' The +1 undoes the -1 applied when reading.
         romBytes(offset + 1) = (cboList.SelectedIndex + 1).ToString("X2")
         ' The whole file is rewritten from romBytes, not just the changed pair.

@@ -66,9 +66,9 @@ Module modListOrCombo
             Dim combo As ComboBox = CType(sender, ComboBox)
             Select Case e.KeyCode
                 Case Keys.Up
-                    ComboHandler(sender, e, 0, combo.Items.Count - 1)
+                    ComboHandler(combo, e, 0, combo.Items.Count - 1)
                 Case Keys.Down
-                    ComboHandler(sender, e, combo.Items.Count - 1, 0)
+                    ComboHandler(combo, e, combo.Items.Count - 1, 0)
                 Case Keys.Left
                     With combo
                         If Not .DropDownStyle = ComboBoxStyle.DropDownList Then
@@ -77,7 +77,7 @@ Module modListOrCombo
                             ' like Up.
                             If .SelectionLength = 0 AndAlso Not e.Shift AndAlso .SelectionStart = 0 Then .SelectionStart = .Text.Length : e.Handled = True
                         Else
-                            ComboHandler(sender, e, 0, combo.Items.Count - 1)
+                            ComboHandler(combo, e, 0, combo.Items.Count - 1)
                         End If
                     End With
                 Case Keys.Right
@@ -87,7 +87,7 @@ Module modListOrCombo
                             ' to the start. In a DropDownList, Right wraps like Down.
                             If .SelectionLength = 0 AndAlso Not e.Shift AndAlso .SelectionStart = .Text.Length Then .SelectionStart = 0 : e.Handled = True
                         Else
-                            ComboHandler(sender, e, combo.Items.Count - 1, 0)
+                            ComboHandler(combo, e, combo.Items.Count - 1, 0)
                         End If
                     End With
             End Select
