@@ -59,7 +59,7 @@ Module modListType
     ''' With a DataSource set, each item must be a DataRowView and DisplayMember must name one of
     ''' its columns.
     ''' </summary>
-    Private Function CBHasDataSource(ByVal cbo As ComboBox, ByVal index As Integer) As String
+    Private Function CBDataSourceText(ByVal cbo As ComboBox, ByVal index As Integer) As String
         Dim dataRow As DataRowView = DirectCast(cbo.Items(index), DataRowView)
         Return dataRow(cbo.DisplayMember).ToString
     End Function
@@ -98,7 +98,7 @@ Module modListType
             ' current item stays selected while it still matches. With no match the selection is
             ' unchanged.
             For i As Integer = cbo.SelectedIndex To cbo.Items.Count - 1
-                item = If(IsNothing(cbo.DataSource), cbo.Items(i).ToString, CBHasDataSource(cbo, i))
+                item = If(IsNothing(cbo.DataSource), cbo.Items(i).ToString, CBDataSourceText(cbo, i))
                 ' Items shorter than the prefix are skipped, which keeps Substring in range.
                 If item.Trim.Length >= input.Length Then
                     If item.Trim.ToLower.Substring(0, input.Length) = input.ToLower Then
@@ -147,13 +147,13 @@ Module modListType
     End Sub
 
     ''' <summary>
-    ''' length is the last index searched, inclusive. When start exceeds it, nothing is searched and
-    ''' False is returned. Each searched item needs a character left after trimming.
+    ''' lastIndex is the last index searched, inclusive. When start exceeds it, nothing is searched
+    ''' and False is returned. Each searched item needs a character left after trimming.
     ''' </summary>
-    Private Function IsFoundCB(ByVal cbo As ComboBox, ByVal start As Integer, ByVal length As Integer, ByVal letter As String) As Boolean
+    Private Function IsFoundCB(ByVal cbo As ComboBox, ByVal start As Integer, ByVal lastIndex As Integer, ByVal letter As String) As Boolean
         Dim item As String
-        For i As Integer = start To length
-            item = If(IsNothing(cbo.DataSource), cbo.Items(i).ToString, CBHasDataSource(cbo, i))
+        For i As Integer = start To lastIndex
+            item = If(IsNothing(cbo.DataSource), cbo.Items(i).ToString, CBDataSourceText(cbo, i))
             If item.Trim.ToLower.Substring(0, 1) = letter.ToLower Then
                 cbo.SelectedIndex = i
                 Return True
@@ -162,8 +162,8 @@ Module modListType
         Return False
     End Function
 
-    Private Function IsFoundDGV(ByVal dgv As DataGridView, ByVal start As Integer, ByVal length As Integer, ByVal letter As String) As Boolean
-        For i As Integer = start To length
+    Private Function IsFoundDGV(ByVal dgv As DataGridView, ByVal start As Integer, ByVal lastIndex As Integer, ByVal letter As String) As Boolean
+        For i As Integer = start To lastIndex
             If dgv(dgv.CurrentCell.ColumnIndex, i).Value.ToString.Trim.ToLower.Substring(0, 1) = letter.ToLower Then
                 dgv.CurrentCell = dgv(dgv.CurrentCell.ColumnIndex, i)
                 Return True
@@ -172,10 +172,10 @@ Module modListType
         Return False
     End Function
 
-    Private Function IsFoundLB(ByVal lst As ListBox, ByVal start As Integer, ByVal length As Integer, ByVal letter As String) As Boolean
+    Private Function IsFoundLB(ByVal lst As ListBox, ByVal start As Integer, ByVal lastIndex As Integer, ByVal letter As String) As Boolean
         Dim item As String
-        For i As Integer = start To length
-            item = If(IsNothing(lst.DataSource), lst.Items(i).ToString, LBHasDataSource(lst, i))
+        For i As Integer = start To lastIndex
+            item = If(IsNothing(lst.DataSource), lst.Items(i).ToString, LBDataSourceText(lst, i))
             If item.Trim.ToLower.Substring(0, 1) = letter.ToLower Then
                 lst.SelectedIndex = i
                 Return True
@@ -192,7 +192,7 @@ Module modListType
         input = String.Empty
     End Sub
 
-    Private Function LBHasDataSource(ByVal lst As ListBox, ByVal index As Integer) As String
+    Private Function LBDataSourceText(ByVal lst As ListBox, ByVal index As Integer) As String
         Dim dataRow As DataRowView = DirectCast(lst.Items(index), DataRowView)
         Return dataRow(lst.DisplayMember).ToString
     End Function
@@ -231,7 +231,7 @@ Module modListType
         Else
             input &= e.KeyChar.ToString
             For i As Integer = lst.SelectedIndex To lst.Items.Count - 1
-                item = If(IsNothing(lst.DataSource), lst.Items(i).ToString, LBHasDataSource(lst, i))
+                item = If(IsNothing(lst.DataSource), lst.Items(i).ToString, LBDataSourceText(lst, i))
                 If item.Trim.Length >= input.Length Then
                     If item.Trim.ToLower.Substring(0, input.Length) = input.ToLower Then
                         lst.SetSelected(i, True)
